@@ -68,6 +68,7 @@ Public Class frmMain
                 zz = Shell("ftp -s:ftpload.dat " + IP, AppWinStyle.NormalFocus, True, (60000))
                 If zz <> 0 Then
                     Process = 5  ' Set process to the timeout error number.
+                    Timer1.Enabled = True
                 Else
                     ' Wait for disconnection
                     Process = 1
