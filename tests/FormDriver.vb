@@ -23,7 +23,7 @@ Class RunningForm
         uiThread.Start()
         shown.WaitOne()
         Form = created
-        Assert.True(WaitFor(Function() Ui(Function() Form.ActiveForm Is Form), 5))
+        Assert.True(WaitFor(Function() Ui(Function() Windows.Forms.Form.ActiveForm Is Form), 5))
     End Sub
 
     Function Ui(Of T)(read As Func(Of T)) As T
