@@ -14,10 +14,10 @@ Class RunningForm
         Dim shown As New Threading.ManualResetEvent(False)
         Dim created As frmMain = Nothing
         uiThread = New Threading.Thread(Sub()
-                                      created = New frmMain()
-                                      AddHandler created.Shown, Sub() shown.Set()
-                                      Application.Run(created)
-                                  End Sub)
+                                            created = New frmMain()
+                                            AddHandler created.Shown, Sub() shown.Set()
+                                            Application.Run(created)
+                                        End Sub)
         uiThread.IsBackground = True  ' A failed test leaves no thread that keeps the run going.
         uiThread.SetApartmentState(Threading.ApartmentState.STA)
         uiThread.Start()
