@@ -14,7 +14,7 @@ Public Class frmMain
 
         ' Build IP address from textboxes
         If txtIP1.Text <> "" And txtIP2.Text <> "" And txtIP3.Text <> "" And txtIP4.Text <> "" Then
-            ' Keys are limited to digits and MaxLength is 3, so CSng cannot fail here. Each octet
+            ' TextChanged leaves only numbers and MaxLength is 3, so CSng cannot fail here. Each octet
             ' is 0 to 999, and this rejects 256 and above.
             If (CSng(txtIP1.Text) < 256) And (CSng(txtIP2.Text) < 256) And (CSng(txtIP3.Text) < 256) And (CSng(txtIP4.Text) < 256) Then
                 IP = txtIP1.Text + "." + txtIP2.Text + "." + txtIP3.Text + "." + txtIP4.Text
@@ -219,8 +219,8 @@ Public Class frmMain
         Dim txt As TextBox = sender
         If txt.Text <> "" Then
             ' The text is normalised through a number, so "007" becomes "7" and the built address
-            ' has no leading zeros.
-            txt.Text = CStr(CSng(txt.Text)).Trim
+            ' has no leading zeros. Val also reads pasted text that is not a number, as 0.
+            txt.Text = CStr(Val(txt.Text)).Trim
         End If
     End Sub
 

@@ -18,6 +18,8 @@ Public Class WindowTests
             Assert.True(running.Ui(Function() running.Form.Controls("txtIP3").Focused))
             running.SetText("txtIP3", "007")
             Assert.Equal("7", running.Text("txtIP3"))
+            running.SetText("txtIP4", "ab")  ' pasted, past the key filter
+            Assert.Equal("0", running.Text("txtIP4"))
         End Using
     End Sub
 
