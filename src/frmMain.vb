@@ -1,10 +1,6 @@
 Public Class frmMain
 
-    ''' <summary>
-    ''' This holds Phase values as plain integers. The Select cases use the numbers, so they must
-    ''' stay in step with the enum.
-    ''' </summary>
-    Dim Process As Integer
+    Dim Process As Phase
     Dim IP As String
 
     Private Sub btnUpgrade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpgrade.Click
@@ -34,7 +30,7 @@ Public Class frmMain
             Application.DoEvents()
 
             ' Start the upload process
-            Process = 0
+            Process = Phase.LoadFile
             Timer1.Enabled = True
         Else
             MsgBox("Error:  Invalid IP address.  Please enter a valid IP address.", MsgBoxStyle.Exclamation)
@@ -61,17 +57,17 @@ Public Class frmMain
         Dim zz As Integer
         Static upCounter As Integer
         Select Case Process
-            Case 0
+            Case Phase.LoadFile
                 Timer1.Enabled = False
                 ' Shell with Wait=True returns 0 only when ftp exits within 60000 ms. Any other
                 ' value means it was still running at the timeout.
                 zz = Shell("ftp -s:ftpload.dat " + IP, AppWinStyle.NormalFocus, True, (60000))
                 If zz <> 0 Then
-                    Process = 5  ' Set process to the timeout error number.
+                    Process = Phase.Error_Shell_Timeout
                     Timer1.Enabled = True
                 Else
                     ' Wait for disconnection
-                    Process = 1
+                    Process = Phase.WaitingForDisconnection
                     ' Starting at 4 makes the first ping come 2 ticks (1 s) after the upload.
                     ' Later pings come every 6 ticks (3 s).
                     upCounter = 4
@@ -79,14 +75,14 @@ Public Class frmMain
                     ProgressBar1.Visible = True
                     Timer1.Enabled = True
                 End If
-            Case 1
+            Case Phase.WaitingForDisconnection
                 ' The bar is not reset between the two waits, so both together get 120 ticks. At
                 ' the 500 ms interval that is 60 s in all, which matches the "up to 1 minute"
                 ' message.
                 If ProgressBar1.Value < 120 Then
                     ProgressBar1.Value += 1
                 Else
-                    Process = 6
+                    Process = Phase.Error_WaitingForDisconnection_Timeout
                     ' The timer stays enabled, so the error case shows its message on the next
                     ' tick.
                     Exit Select
@@ -110,7 +106,7 @@ Public Class frmMain
                             "Process could take up to 1 minute"
                             Application.DoEvents()
                             ' Wait for reconnection
-                            Process = 2
+                            Process = Phase.WaitingForReconnection
                         End If
                     Catch ex As Exception
                         upCounter = 0
@@ -120,14 +116,14 @@ Public Class frmMain
                         "Process could take up to 1 minute"
                         Application.DoEvents()
                         ' Wait for reconnection
-                        Process = 2
+                        Process = Phase.WaitingForReconnection
                     End Try
                 End If
-            Case 2
+            Case Phase.WaitingForReconnection
                 If ProgressBar1.Value < 120 Then
                     ProgressBar1.Value += 1
                 Else
-                    Process = 7
+                    Process = Phase.Error_WaitingForReconnection_Timeout
                     Exit Select
                 End If
                 upCounter += 1
@@ -141,9 +137,9 @@ Public Class frmMain
                             "Upgrade Finished."
                             Application.DoEvents()
                             upCounter = 0
-                            ' The timer stops here, so nothing runs for phase 4 after success.
+                            ' The timer stops here, so nothing runs for the Finished phase.
                             Timer1.Enabled = False
-                            Process = 4
+                            Process = Phase.Finished
                             EnableUI()
                             Exit Select
                         Else
@@ -152,10 +148,10 @@ Public Class frmMain
                             "Please wait..." + vbCrLf + _
                             "Process could take up to 1 minute"
                             Application.DoEvents()
-                            Process = 2
+                            Process = Phase.WaitingForReconnection
                         End If
                     Catch ex As Exception
-                        Process = 2
+                        Process = Phase.WaitingForReconnection
                         lblProgress.Text = "Ping Error.  Possible Network Disconnection." + vbCrLf + _
                         "Waiting for device reset." + vbCrLf + _
                         "Please wait..." + vbCrLf + _
@@ -163,15 +159,15 @@ Public Class frmMain
                         Application.DoEvents()
                     End Try
                 End If
-            Case 3
+            Case Phase.DeleteConfiguration
                 ' Wait for delete of configuration
-            Case 5    ' Error:  ftp Shell timeout
+            Case Phase.Error_Shell_Timeout
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
                 lblProgress.Text = "DOS command prompt timeout error!" + vbCrLf + _
                 "File never uploaded."
                 EnableUI()
-            Case 6    ' Error:  Waiting For Disconnection timeout
+            Case Phase.Error_WaitingForDisconnection_Timeout
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
                 lblProgress.Text = "Waiting for device reset error!" + vbCrLf + _
@@ -179,7 +175,7 @@ Public Class frmMain
                 "File may have not uploaded." + vbCrLf + _
                 "Check web page for software version."
                 EnableUI()
-            Case 7    ' Error:  Waiting For Reconnection timeout
+            Case Phase.Error_WaitingForReconnection_Timeout
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
                 lblProgress.Text = "Waiting for device reset error!" + vbCrLf + _

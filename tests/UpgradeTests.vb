@@ -19,8 +19,8 @@ Public Class UpgradeTests
         End Using
     End Sub
 
-    ' Phases 1 and 2 share the bar's 120 ticks; moving it near its end once phase 1 has begun
-    ' spares waiting the whole minute.
+    ' The disconnection and reconnection waits share the bar's 120 ticks; moving it near its end
+    ' once the first wait has begun spares waiting the whole minute.
     <Theory>
     <InlineData(0, "Module never disconnected.")>
     <InlineData(600, "Module never reconnected.")>
