@@ -54,15 +54,15 @@ Public Class frmMain
     End Sub
 
     Private Sub PhaseProcess()
-        Dim zz As Integer
+        Dim shellResult As Integer
         Static upCounter As Integer
         Select Case Process
             Case Phase.LoadFile
                 Timer1.Enabled = False
                 ' Shell with Wait=True returns 0 only when ftp exits within 60000 ms. Any other
                 ' value means it was still running at the timeout.
-                zz = Shell("ftp -s:ftpload.dat " + IP, AppWinStyle.NormalFocus, True, (60000))
-                If zz <> 0 Then
+                shellResult = Shell("ftp -s:ftpload.dat " + IP, AppWinStyle.NormalFocus, True, 60000)
+                If shellResult <> 0 Then
                     Process = Phase.Error_Shell_Timeout
                     Timer1.Enabled = True
                 Else
@@ -248,7 +248,7 @@ Public Class frmMain
         End
     End Sub
 
-    Private Sub Form1_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If txtIP2.CanFocus Then
             txtIP1.Focus()
         End If
@@ -296,7 +296,7 @@ Public Class frmMain
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
         Dim destination As String
-        Dim Name As String
+        Dim fileName As String
 
         ' Every chosen image is copied to this one fixed name, overwriting the previous one.
         destination = Application.StartupPath + "\image.bin"
@@ -306,14 +306,12 @@ Public Class frmMain
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Try
                 FileSystem.FileCopy(OpenFileDialog1.FileName, destination)
-                Dim Object1 As System.IO.FileInfo
-                Object1 = New System.IO.FileInfo(OpenFileDialog1.FileName)
-                Name = Object1.Name
-                lblProgress.Text = "Opened and saved file:  " + Name
+                fileName = New System.IO.FileInfo(OpenFileDialog1.FileName).Name
+                lblProgress.Text = "Opened and saved file:  " + fileName
                 lblProgress.Text = lblProgress.Text + vbCrLf + "Only need to perform again when changing files."
                 lblProgress.Text = lblProgress.Text + vbCrLf + "Enter IP address and press the Upgrade button."
-            Catch ro As Exception
-                MsgBox("File Open And Copy Error." + vbCrLf + ro.Message)
+            Catch ex As Exception
+                MsgBox("File Open And Copy Error." + vbCrLf + ex.Message)
             End Try
         End If
         ' The file dialog can leave the working directory where the file was picked, so it is set
